@@ -1,0 +1,13 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' COM-visible with fixed values 0 to 3, set by member order, so only append.
+''' </summary>
+<ComVisible(True)> _
+<Guid("E58CFC18-40B2-48EA-ABAE-25A79FEBDD52")> _
+Public Enum ENETModuleType
+    [Module]
+    [Class]
+    [Structure]
+    [Interface]
+End Enum

@@ -1,0 +1,16 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' COM interface with a fixed GUID. Loads an assembly by short name, full name, name with version,
+''' culture and key token, or file path.
+''' </summary>
+<ComVisible(True)> _
+<Guid("FD7CECDB-911A-48c1-A36B-2192BF21244F")> _
+Public Interface INETAssemblyLoader
+    ReadOnly Property ErrorMessage() As String
+
+    Function LoadAssembly(ByVal AssemblyName As String) As INETAssemblyInfo
+    Function LoadAssemblyFullName(ByVal AssemblyName As String) As INETAssemblyInfo
+    Function LoadAssemblySpecific(ByVal AssemblyName As String, ByVal Version As String, ByVal Culture As String, ByVal PublicKeyToken As String) As INETAssemblyInfo
+    Function LoadFile(ByVal Filename As String) As INETAssemblyInfo
+End Interface

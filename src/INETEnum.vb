@@ -1,0 +1,12 @@
+Imports System.Runtime.InteropServices
+
+''' <summary>
+''' COM interface with a fixed GUID. Reordering or inserting members changes the layout that
+''' existing clients bind to.
+''' </summary>
+<ComVisible(True)> _
+<Guid("F3F72132-093C-483d-9D21-D4FFB84125AC")> _
+Public Interface INETEnum
+    ReadOnly Property DataType() As String
+    ReadOnly Property Constants() As INETEnumConstant()
+End Interface
