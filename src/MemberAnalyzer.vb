@@ -92,11 +92,12 @@ Friend Class MemberAnalyzer
                 End If
             Case MemberTypes.Property
                 Dim Props As PropertyInfo = CType(Member, PropertyInfo)
-                Dim GetMethod As MethodInfo = Props.GetGetMethod
-                Dim SetMethod As MethodInfo = Props.GetSetMethod
+                Dim GetMethod As MethodInfo = Props.GetGetMethod(nonPublic:=True)
+                Dim SetMethod As MethodInfo = Props.GetSetMethod(nonPublic:=True)
 
-                ' Each accessor is filtered separately. A property with a public getter and a
-                ' private setter therefore comes out as a ReadOnly Get alone.
+                ' Each accessor, public or not, is filtered separately. A property with a public
+                ' getter and a private setter therefore comes out as a ReadOnly Get alone unless
+                ' private members are accepted.
                 If GetMethod IsNot Nothing Then
                     If Not AcceptScope(GetMethod) Then GetMethod = Nothing
                 End If
@@ -112,10 +113,10 @@ Friend Class MemberAnalyzer
                     AnalyzeMethod(GetMethod, ENETProcType.Property, Props.Name, IsDefaultMember(Member))
                 Else
                     'Output as separate get and set
-                    If Props.GetGetMethod IsNot Nothing Then
+                    If Props.GetGetMethod(nonPublic:=True) IsNot Nothing Then
                         AnalyzeMethod(GetMethod, ENETProcType.Get, Props.Name, IsDefaultMember(Member))
                     End If
-                    If Props.GetSetMethod IsNot Nothing Then
+                    If Props.GetSetMethod(nonPublic:=True) IsNot Nothing Then
                         AnalyzeMethod(SetMethod, ENETProcType.Set, Props.Name, IsDefaultMember(Member))
                     End If
                 End If
@@ -439,9 +440,9 @@ Friend Class MemberAnalyzer
                              BindingFlags.GetProperty)
                     If TypeOf Mem Is PropertyInfo Then
                         Prop = Mem
-                        If MInfo.Equals(Prop.GetGetMethod) Then
+                        If MInfo.Equals(Prop.GetGetMethod(nonPublic:=True)) Then
                             Return True
-                        ElseIf MInfo.Equals(Prop.GetSetMethod) Then
+                        ElseIf MInfo.Equals(Prop.GetSetMethod(nonPublic:=True)) Then
                             Return True
                         ElseIf MInfo.Name = "get_" & Prop.Name AndAlso _
                                Prop.GetGetMethod Is Nothing AndAlso _
