@@ -39,16 +39,17 @@ Module Program
     Sub PrintModule(ByVal Mdl As ProASM.INETModule, ByVal Indent As String)
         Dim Late As Object = Mdl
         PrintDoc(Late.Doc, Indent)
-        Console.WriteLine("{0}{1} {2} {3} {4}{5}", Indent, Late.Scope, Mdl.Info, Mdl.Type, Late.Name, Mdl.TypeParameters)
+        Console.WriteLine("{0}{1} {2} {3}{4}", Indent, Late.Scope, Mdl.Type, Late.Name, Part("(Of ", Mdl.TypeParameters, ")"))
         If Len(Mdl.Inherits) > 0 Then Console.WriteLine("{0}    Inherits {1}", Indent, Mdl.Inherits)
         If Len(Mdl.Implements) > 0 Then Console.WriteLine("{0}    Implements {1}", Indent, Mdl.Implements)
 
         For Each Proc As ProASM.INETProcedure In Mdl.Procedures
             PrintDoc(Proc.Doc, Indent & "    ")
-            Console.WriteLine("{0}    {1} {2} {3}{4}({5}) As {6} [{7}] Implements {8}", Indent, Proc.Scope, Proc.Type, Proc.Name, Proc.TypeParameters, Proc.Parameters, Proc.ReturnType, Proc.Info, Proc.Implements)
+            Console.WriteLine("{0}    {1} {2} {3}{4}({5}){6}{7}{8}", Indent, Proc.Scope, Proc.Type, Proc.Name, Part("(Of ", Proc.TypeParameters, ")"),
+                              Proc.Parameters, Part(" As ", Proc.ReturnType), Part(" [", If(Proc.Info = 0, "", Proc.Info.ToString), "]"), Part(" Implements ", Proc.Implements))
         Next
         For Each Field As ProASM.INETField In Mdl.Fields
-            Console.WriteLine("{0}    {1} {2} {3} As {4} = {5}", Indent, Field.Scope, Field.Info, Field.Name, Field.DataType, Field.Value)
+            Console.WriteLine("{0}    {1} {2} As {3}{4}", Indent, Field.Scope, Field.Name, Field.DataType, Part(" = ", Field.Value))
         Next
         For Each Enm As Object In Mdl.Enums
             PrintEnum(Enm, Indent & "    ")
@@ -57,6 +58,11 @@ Module Program
             PrintModule(Nested, Indent & "    ")
         Next
     End Sub
+
+    ' Text between Before and After, or nothing when Text is empty.
+    Function Part(ByVal Before As String, ByVal Text As String, Optional ByVal After As String = "") As String
+        Return If(Len(Text) > 0, Before & Text & After, "")
+    End Function
 
     Sub PrintDoc(ByVal Doc As String, ByVal Indent As String)
         If Len(Doc) > 0 Then Console.WriteLine("{0}''' {1}", Indent, Doc.Trim)
