@@ -107,7 +107,8 @@ Public Class ProASMTests
 
     <Fact>
     Public Sub ProceduresAreDeclaredInVisualBasic()
-        Dim Shape As String() = Describe(FindModule(Load(False), "Shape"))
+        Dim ShapeModule As INETModule = FindModule(Load(False), "Shape")
+        Dim Shape As String() = Describe(ShapeModule)
         Assert.Contains("Public Sub Move(ByVal Dx As System.Integer, Optional ByRef Dy As System.Integer = 2) As  [Overridable]", Shape)
         Assert.Contains("Public Sub Log(ParamArray ByVal Items As System.String()) As  [None]", Shape)
         Assert.Contains("Public Function Make() As Shape [Shared]", Shape)
@@ -117,7 +118,7 @@ Public Class ProASMTests
         Assert.Contains("Public Function Area() As System.Double [MustOverride] IShape.Area", Shape)
         ' Event accessors and the event's delegate are not listed of their own.
         Assert.DoesNotContain(Shape, Function(P) P.Contains("add_") OrElse P.Contains("remove_"))
-        Assert.Empty(Names(FindModule(Load(False), "Shape").NestedModules).Where(Function(N) N.Contains("EventHandler")))
+        Assert.Empty(Names(ShapeModule.NestedModules).Where(Function(N) N.Contains("EventHandler")))
     End Sub
 
     <Fact>
@@ -160,7 +161,8 @@ Public Class ProASMTests
 
     <Fact>
     Public Sub FieldsGiveConstantsAsLiteralsAndVariablesWithReadOnly()
-        Dim Shape As INETModule = FindModule(Load(False), "Shape")
+        Dim Info As INETAssemblyInfo = Load(False)
+        Dim Shape As INETModule = FindModule(Info, "Shape")
         Assert.Equal({"10", """Say """"hi""""""", "ChrW(9)", "1.5"},
                      {"Limit", "Title", "Tab", "Ratio"}.Select(Function(N) Field(Shape, N).Value).ToArray)
         Assert.True(Field(Shape, "Limit").IsConst)
@@ -170,7 +172,7 @@ Public Class ProASMTests
         Assert.False(Origin.IsConst)
         Assert.Equal(ENETVariableInfo.ReadOnly, Origin.Info)
         Assert.Null(Origin.Value)
-        Assert.Equal(ENETVariableInfo.None, Field(FindModule(Load(False), "Point"), "X").Info)
+        Assert.Equal(ENETVariableInfo.None, Field(FindModule(Info, "Point"), "X").Info)
     End Sub
 
     <Fact>
@@ -183,11 +185,12 @@ Public Class ProASMTests
 
     <Fact>
     Public Sub DocumentationComesFromTheXmlBesideTheFile()
-        Dim Shape As INETModule = FindModule(Load(False), "Shape")
+        Dim Info As INETAssemblyInfo = Load(False)
+        Dim Shape As INETModule = FindModule(Info, "Shape")
         Assert.Equal("<summary>A shape on a plane.</summary>", CStr(CObj(Shape).Doc).Trim)
         Assert.Equal("<summary>Logs the items.</summary>", Shape.Procedures.Single(Function(P) P.Name = "Log").Doc.Trim)
         Assert.Equal("<summary>Raised when the shape moves.</summary>", Shape.Procedures.Single(Function(P) P.Name = "Moved").Doc.Trim)
-        Assert.Equal("<summary>Colours of a shape.</summary>", CStr(CObj(Load(False).Enums(0)).Doc).Trim)
+        Assert.Equal("<summary>Colours of a shape.</summary>", CStr(CObj(Info.Enums(0)).Doc).Trim)
 
         Assert.Null(CObj(FindModule(Load(False, Doc:=False), "Shape")).Doc)
     End Sub
