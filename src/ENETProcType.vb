@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' COM-visible with a fixed GUID. Member order sets the values 0 to 7 that clients see, so only
 ''' append.
 ''' </summary>
-<Guid("E2FDEC51-8FDC-425a-A334-C5C5D1632283")> _
+<Guid("EE3ADBB7-AE6D-490c-9B50-AD581FFE0B9C")> _
 <ComVisible(True)> _
 Public Enum ENETProcType
     [Sub]

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' COM-visible with fixed values 0 to 5. Unknown (0) is what ResolveScope returns when no flag is
 ''' set.
 ''' </summary>
-<Guid("EE3ADBB7-AE6D-490c-9B50-AD581FFE0B9C")> _
+<Guid("E2FDEC51-8FDC-425a-A334-C5C5D1632283")> _
 <ComVisible(True)> _
 Public Enum ENETScope
     Unknown

@@ -41,8 +41,8 @@ Friend Module Enums
     '     PASMModuleInfo: E42E7195-B4D3-4540-B2F5-F9D8FB3CA56B                                             FLAGS
     '     PASMVariableInfo: E45A67EB-D6CB-4005-BDE6-6E98530C1A84                                           FLAGS
 
-    Friend Const GUID_ENETScope As String = "EE3ADBB7-AE6D-490c-9B50-AD581FFE0B9C" 'ProASM Scope <ComVisible(True)>
-    Friend Const GUID_ENETProcType As String = "E2FDEC51-8FDC-425a-A334-C5C5D1632283" 'ProASM ProcType <ComVisible(True)>
+    Friend Const GUID_ENETScope As String = "E2FDEC51-8FDC-425a-A334-C5C5D1632283" 'ProASM Scope <ComVisible(True)>
+    Friend Const GUID_ENETProcType As String = "EE3ADBB7-AE6D-490c-9B50-AD581FFE0B9C" 'ProASM ProcType <ComVisible(True)>
     Friend Const GUID_ENETMethodInfo As String = "EF357219-56EF-44fb-A76D-394224B2680A" 'ProASM FunctionType <ComVisible(True)>
     Friend Const GUID_ENETModuleType As String = "E58CFC18-40B2-48EA-ABAE-25A79FEBDD52" 'ProASM ModuleType <ComVisible(True)>
     Friend Const GUID_ENETModuleInfo As String = "E42E7195-B4D3-4540-B2F5-F9D8FB3CA56B" 'ProASM ModuleInfo <ComVisible(True)>
