@@ -166,11 +166,12 @@ Friend Class MemberAnalyzer
         Dim EventHandlerClass As Type = Evt.EventHandlerType
         Dim ImplementsList As String = GetEventImplementsList(Evt)
         Dim Member As MemberInfo
-        ' The event's scope is taken from the delegate type's nested visibility rather than
-        ' from its add/remove methods.
-        Dim Scope As ENETScope = ResolveScope(EventHandlerClass.IsNestedPublic, EventHandlerClass.IsNestedAssembly, _
-                                       EventHandlerClass.IsNestedFamily, EventHandlerClass.IsNestedPrivate, _
-                                       EventHandlerClass.IsNestedFamORAssem, EventHandlerClass.IsNestedFamANDAssem)
+        ' The event's scope is taken from its add method, since the delegate type may be declared
+        ' anywhere.
+        Dim AddMethod As MethodInfo = Evt.GetAddMethod(nonPublic:=True)
+        Dim Scope As ENETScope = ResolveScope(AddMethod.IsPublic, AddMethod.IsAssembly, _
+                                       AddMethod.IsFamily, AddMethod.IsPrivate, _
+                                       AddMethod.IsFamilyOrAssembly, AddMethod.IsFamilyAndAssembly)
         ' The delegate's Invoke method carries the event's parameter list and return type.
         ' Only the first method named Invoke is used.
         For Each Member In EventHandlerClass.GetMember("Invoke")

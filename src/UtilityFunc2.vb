@@ -75,8 +75,8 @@ Module UtilityFunc2
     End Function
 
     Friend Function HasEvent(ByVal Type As Type, ByVal EventName As String) As Boolean
-        Dim EventInfo As MemberInfo() = Type.GetMember(EventName, MemberTypes.Event, GMFlags And BindingFlags.DeclaredOnly)
-        If Not EventInfo Is Nothing Then
+        Dim EventInfo As MemberInfo() = Type.GetMember(EventName, MemberTypes.Event, GMFlags Or BindingFlags.DeclaredOnly)
+        If EventInfo.Length > 0 Then
             Return True
         End If
     End Function
