@@ -25,7 +25,9 @@ Module TypeUtilities
         If sp_attr <> GenericParameterAttributes.None Then
             If (sp_attr And Reflection.GenericParameterAttributes.ReferenceTypeConstraint) <> 0 Then ret.Add("Class")
             If (sp_attr And Reflection.GenericParameterAttributes.NotNullableValueTypeConstraint) <> 0 Then ret.Add("Structure")
-            If (sp_attr And Reflection.GenericParameterAttributes.DefaultConstructorConstraint) <> 0 Then ret.Add("New")
+            ' Structure already implies New, and Visual Basic does not allow both.
+            If (sp_attr And Reflection.GenericParameterAttributes.DefaultConstructorConstraint) <> 0 _
+            AndAlso (sp_attr And Reflection.GenericParameterAttributes.NotNullableValueTypeConstraint) = 0 Then ret.Add("New")
         End If
         Return ret
     End Function
@@ -234,7 +236,14 @@ Module TypeUtilities
                 If j > 0 Then
                     For i = 0 To j - 1
                         Dim p As Type = GenArg.GetGenericParameterConstraints()(i)
-                        If i > 0 Then AsName &= ", "
+                        ' Metadata stores Structure with a System.ValueType constraint, which Visual
+                        ' Basic does not write.
+                        If p.FullName = "System.ValueType" AndAlso _
+                           (GenArg.GenericParameterAttributes And Reflection.GenericParameterAttributes.NotNullableValueTypeConstraint) <> 0 Then
+                            j -= 1
+                            Continue For
+                        End If
+                        If Len(AsName) > 0 Then AsName &= ", "
                         If NDGTPW >= 4 Then
                             AsName &= p.ToString()
                         ElseIf Context Is Nothing Then

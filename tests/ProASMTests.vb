@@ -102,7 +102,7 @@ Public Class ProASMTests
     Public Sub GenericParametersCarryTheirConstraints()
         Dim Box As INETModule = FindModule(Load(False), "Box")
         Assert.Equal("T As {System.IComparable, Class, New}", Box.TypeParameters)
-        Assert.Contains("Public Function PickU As {System.ValueType, Structure, New}(ByVal Value As U) As T [None]", Describe(Box))
+        Assert.Contains("Public Function PickU As Structure(ByVal Value As U) As T [None]", Describe(Box))
     End Sub
 
     <Fact>
