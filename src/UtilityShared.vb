@@ -51,8 +51,9 @@ Module UtilityShared
                 Return "False"
             End If
         ElseIf TypeOf value Is Date Then
-            ' VB date literals are month-first; in Format, nn means minutes.
-            Return "#" & Format(value, "m\/d\/yyyy h\:nn\:ss AM/PM") & "#"
+            ' VB date literals are month-first; in a .NET format, M is the month, mm the minutes
+            ' and tt the AM/PM designator.
+            Return "#" & CDate(value).ToString("M\/d\/yyyy h\:mm\:ss tt", Globalization.CultureInfo.InvariantCulture) & "#"
         ElseIf IsNumeric(value) Then
             ' Str always uses "." as the decimal separator and pads positive numbers with a
             ' leading space, which LTrim removes.
