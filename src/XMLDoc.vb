@@ -45,8 +45,8 @@ Class XMLDoc
             s = Member.DeclaringType.Namespace & "."
         End If
         If TypeOf Member Is System.Reflection.ConstructorInfo Then
-            ' Documentation IDs name constructors "#ctor".
-            s &= Member.DeclaringType.Name & ".#ctor"
+            ' Documentation IDs name constructors "#ctor" and Shared constructors "#cctor".
+            s &= Member.DeclaringType.Name & If(CType(Member, System.Reflection.MethodBase).IsStatic, ".#cctor", ".#ctor")
         Else
             s &= Member.DeclaringType.Name & "." & Member.Name
         End If
@@ -79,7 +79,8 @@ Class XMLDoc
                 If paramindex > 0 Then s &= ","
                 Dim p As Type = ParamList(paramindex).ParameterType
                 If Len(p.Namespace) > 0 Then s &= p.Namespace & "."
-                s &= p.Name
+                ' Documentation IDs mark a ByRef parameter with @ where reflection uses &.
+                s &= Replace(p.Name, "&", "@")
                 p = Nothing
             Next
             s &= ")"
