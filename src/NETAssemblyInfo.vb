@@ -161,6 +161,8 @@ Public NotInheritable Class NETAssemblyInfo
                 If XMLDoc Is Nothing Then XMLDoc = New XMLDoc("")
             End If
 
+            EnumList.Clear()
+            ModuleList.Clear()
             On Error Resume Next
             Dim Type As Type
             For Each Type In Me.GetTypeList
@@ -236,6 +238,7 @@ Public NotInheritable Class NETAssemblyInfo
                 EnumList = Nothing
                 ModuleList = Nothing
 
+                RemoveHandler instance.ReflectionOnlyAssemblyResolve, AddressOf Resolve
                 instance = Nothing
             End If
         End If
