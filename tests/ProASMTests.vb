@@ -110,14 +110,17 @@ Public Class ProASMTests
         Dim ShapeModule As INETModule = FindModule(Load(False), "Shape")
         Dim Shape As String() = Describe(ShapeModule)
         Assert.Contains("Public Sub Move(ByVal Dx As System.Integer, Optional ByRef Dy As System.Integer = 2) As  [Overridable]", Shape)
+        Assert.Contains("Public Sub Meet(Optional ByVal At As System.DateTime = #1/2/2000 3:04:05 PM#) As  [None]", Shape)
         Assert.Contains("Public Sub Log(ParamArray ByVal Items As System.String()) As  [None]", Shape)
         Assert.Contains("Public Function Make() As Shape [Shared]", Shape)
         Assert.Contains("Protected Constructor New() As  [None]", Shape)
         Assert.Contains("Public Get Item(ByVal Index As System.Integer) As System.Integer [Default, ReadOnly]", Shape)
         Assert.Contains("Public Event Moved(ByVal Distance As System.Integer) As  [None]", Shape)
         Assert.Contains("Public Function Area() As System.Double [MustOverride] IShape.Area", Shape)
-        ' Event accessors and the event's delegate are not listed of their own.
-        Assert.DoesNotContain(Shape, Function(P) P.Contains("add_") OrElse P.Contains("remove_"))
+        Assert.Contains("Public Event Changed(ByVal sender As Object, ByVal e As EventArgs) As  [None]", Shape)
+        ' Event accessors and the event's delegate are not listed of their own; a method only named like one is.
+        Assert.DoesNotContain(Shape, Function(P) P.Contains("_Moved") OrElse P.Contains("_Changed"))
+        Assert.Contains("Public Sub add_Ghost() As  [None]", Shape)
         Assert.Empty(Names(ShapeModule.NestedModules).Where(Function(N) N.Contains("EventHandler")))
     End Sub
 
@@ -153,10 +156,16 @@ Public Class ProASMTests
         Assert.Contains("Protected Sub Guard() As  [None]", Describe(Exposed))
         Assert.DoesNotContain(Describe(Exposed), Function(P) P.Contains("Inside"))
         Assert.Null(Field(Exposed, "Count"))
+        Assert.DoesNotContain(Describe(Exposed), Function(P) P.Contains("Quiet"))
 
         Dim All As INETModule = FindModule(Load(True), "Shape")
         Assert.Contains("Friend Sub Inside() As  [None]", Describe(All))
         Assert.Equal(ENETScope.Friend, Field(All, "Count").Scope)
+        Assert.Contains("Private Event Quiet(ByVal sender As Object, ByVal e As EventArgs) As  [None]", Describe(All))
+
+        ' COM clients bind to the scope and procedure type enumerations by these identities.
+        Assert.Equal({New Guid("E2FDEC51-8FDC-425a-A334-C5C5D1632283"), New Guid("EE3ADBB7-AE6D-490c-9B50-AD581FFE0B9C")},
+                     {GetType(ENETScope).GUID, GetType(ENETProcType).GUID})
     End Sub
 
     <Fact>
@@ -189,6 +198,7 @@ Public Class ProASMTests
         Dim Shape As INETModule = FindModule(Info, "Shape")
         Assert.Equal("<summary>A shape on a plane.</summary>", CStr(CObj(Shape).Doc).Trim)
         Assert.Equal("<summary>Logs the items.</summary>", Shape.Procedures.Single(Function(P) P.Name = "Log").Doc.Trim)
+        Assert.Equal("<summary>Moves the shape.</summary>", Shape.Procedures.Single(Function(P) P.Name = "Move").Doc.Trim)
         Assert.Equal("<summary>Raised when the shape moves.</summary>", Shape.Procedures.Single(Function(P) P.Name = "Moved").Doc.Trim)
         Assert.Equal("<summary>Colours of a shape.</summary>", CStr(CObj(Info.Enums(0)).Doc).Trim)
 

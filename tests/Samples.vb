@@ -31,10 +31,21 @@ Namespace Samples
 
         ''' <summary>Raised when the shape moves.</summary>
         Public Event Moved(ByVal Distance As Integer)
+        Public Event Changed As EventHandler
+        Private Event Quiet As EventHandler
+
+        ' Named like an event accessor, but no event Ghost exists.
+        <SpecialName()>
+        Public Sub add_Ghost()
+        End Sub
 
         Public MustOverride Function Area() As Double Implements IShape.Area
 
+        ''' <summary>Moves the shape.</summary>
         Public Overridable Sub Move(ByVal Dx As Integer, Optional ByRef Dy As Integer = 2)
+        End Sub
+
+        Public Sub Meet(Optional ByVal At As Date = #1/2/2000 3:04:05 PM#)
         End Sub
 
         ''' <summary>Logs the items.</summary>
