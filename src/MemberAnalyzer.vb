@@ -113,10 +113,10 @@ Friend Class MemberAnalyzer
                     AnalyzeMethod(GetMethod, ENETProcType.Property, Props.Name, IsDefaultMember(Member))
                 Else
                     'Output as separate get and set
-                    If Props.GetGetMethod(nonPublic:=True) IsNot Nothing Then
+                    If GetMethod IsNot Nothing Then
                         AnalyzeMethod(GetMethod, ENETProcType.Get, Props.Name, IsDefaultMember(Member))
                     End If
-                    If Props.GetSetMethod(nonPublic:=True) IsNot Nothing Then
+                    If SetMethod IsNot Nothing Then
                         AnalyzeMethod(SetMethod, ENETProcType.Set, Props.Name, IsDefaultMember(Member))
                     End If
                 End If
