@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' Bit flags that combine with Or, for example Overrides Or Shared gives 65. New members need the
 ''' next unused power of two.
 ''' </summary>
-<Guid("EF357219-56EF-44fb-A76D-394224B2680A")> _
+<Guid(GUID_ENETMethodInfo)> _
 <ComVisible(True)> _
 <Flags()> _
 Public Enum ENETMethodInfo

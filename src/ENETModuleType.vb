@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' COM-visible with fixed values 0 to 3, set by member order, so only append.
 ''' </summary>
 <ComVisible(True)> _
-<Guid("E58CFC18-40B2-48EA-ABAE-25A79FEBDD52")> _
+<Guid(GUID_ENETModuleType)> _
 Public Enum ENETModuleType
     [Module]
     [Class]

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' COM-visible with a fixed GUID. Member order sets the values 0 to 7 that clients see, so only
 ''' append.
 ''' </summary>
-<Guid("EE3ADBB7-AE6D-490c-9B50-AD581FFE0B9C")> _
+<Guid(GUID_ENETProcType)> _
 <ComVisible(True)> _
 Public Enum ENETProcType
     [Sub]

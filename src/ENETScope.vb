@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' COM-visible with fixed values 0 to 5. Unknown (0) is what ResolveScope returns when no flag is
 ''' set.
 ''' </summary>
-<Guid("E2FDEC51-8FDC-425a-A334-C5C5D1632283")> _
+<Guid(GUID_ENETScope)> _
 <ComVisible(True)> _
 Public Enum ENETScope
     Unknown

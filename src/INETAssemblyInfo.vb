@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-<Guid("F0A88510-62CC-4f2c-BDBF-FD4D661AE1A6")> _
+<Guid(GUID_INETAssemblyInfo)> _
 <ComVisible(True)> _
 Public Interface INETAssemblyInfo
 

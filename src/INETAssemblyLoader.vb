@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' culture and key token, or file path.
 ''' </summary>
 <ComVisible(True)> _
-<Guid("FD7CECDB-911A-48c1-A36B-2192BF21244F")> _
+<Guid(GUID_INETAssemblyLoader)> _
 Public Interface INETAssemblyLoader
     ReadOnly Property ErrorMessage() As String
 

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' existing clients bind to.
 ''' </summary>
 <ComVisible(True)> _
-<Guid("F3F72132-093C-483d-9D21-D4FFB84125AC")> _
+<Guid(GUID_INETEnum)> _
 Public Interface INETEnum
     ReadOnly Property DataType() As String
     ReadOnly Property Constants() As INETEnumConstant()

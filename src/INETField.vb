@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' existing clients bind to.
 ''' </summary>
 <ComVisible(True)> _
-<Guid("FDC97AE5-8216-4134-809B-263196229722")> _
+<Guid(GUID_INETField)> _
 Public Interface INETField
     ReadOnly Property DataType() As String
     ReadOnly Property Info() As ENETVariableInfo

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' tree.
 ''' </summary>
 <ComVisible(True)> _
-<Guid("FF30A6FE-7A33-460e-B535-4ED7F683E482")> _
+<Guid(GUID_INETModule)> _
 Public Interface INETModule
 
     ReadOnly Property [Implements]() As String

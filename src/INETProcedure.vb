@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ''' keep their order.
 ''' </summary>
 <ComVisible(True)> _
-<Guid("F33B92FA-F2F8-46d6-8448-660051EE99D0")> _
+<Guid(GUID_INETProcedure)> _
 Public Interface INETProcedure
 
     ReadOnly Property Doc() As String

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' Registered COM clients find this class by this fixed GUID.
 ''' </summary>
-<ComVisible(True), Guid("C4D76B79-4176-4815-B9E7-99F07D68CABD")> _
+<ComVisible(True), Guid(GUID_NETAssemblyLoader_ClassId)> _
 Public Class NETAssemblyLoader
     Implements INETAssemblyLoader
 
