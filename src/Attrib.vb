@@ -40,9 +40,7 @@ Module Attrib
     ''' </summary>
     ''' <remarks>Attrib method, homemade </remarks>
     Friend Function HasAttribute(Type As Type, AttributeName As String) As Boolean
-        ' The cast routes the type through the MemberInfo overload, so types are matched exactly
-        ' as members are.
-        For Each X As CustomAttributeData In Reflection.CustomAttributeData.GetCustomAttributes(CType(Type, MemberInfo))
+        For Each X As CustomAttributeData In Reflection.CustomAttributeData.GetCustomAttributes(Type)
             If X.Constructor.DeclaringType.FullName = AttributeName Then Return True
         Next
         Return False

@@ -510,10 +510,10 @@ Friend Class MemberAnalyzer
                 If TypeOf Mem Is PropertyInfo Then
                     Prop = CType(Mem, PropertyInfo)
                     If Method.Equals(Prop.GetGetMethod) Then
-                        Result = CType(Mem, PropertyInfo)
+                        Result = Prop
                         Exit For
                     ElseIf Method.Equals(Prop.GetSetMethod) Then
-                        Result = CType(Mem, PropertyInfo)
+                        Result = Prop
                         Exit For
                     End If
                 End If
@@ -594,7 +594,7 @@ Friend Class MemberAnalyzer
                 If TypeOf Mem Is EventInfo Then
                     Evt = CType(Mem, EventInfo)
                     If Evt.EventHandlerType Is EventHandlerClass Then
-                        Result = CType(Mem, EventInfo)
+                        Result = Evt
                         Exit For
                     End If
                 End If
@@ -613,7 +613,7 @@ Friend Class MemberAnalyzer
             End Select
         Else
             ' The result depends on the numeric order of ENETScope values.
-            Return (CInt(Scope) >= CInt(AcceptMinScope))
+            Return Scope >= AcceptMinScope
         End If
     End Function
 

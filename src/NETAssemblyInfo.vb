@@ -274,12 +274,10 @@ Public NotInheritable Class NETAssemblyInfo
     End Function
 
     Private Function GetScope(ByVal Type As System.Type) As ENETScope
-        Dim T As System.Type = Type
-
-        If T.DeclaringType Is Nothing Then
-            Return UtilityFunc2.ResolveScope(T.IsPublic, T.IsNotPublic, False, False, False, False)
+        If Type.DeclaringType Is Nothing Then
+            Return UtilityFunc2.ResolveScope(Type.IsPublic, Type.IsNotPublic, False, False, False, False)
         Else
-            Return UtilityFunc2.ResolveScope(T.IsNestedPublic, T.IsNestedAssembly, T.IsNestedFamily, T.IsNestedPrivate, T.IsNestedFamORAssem, T.IsNestedFamANDAssem)
+            Return UtilityFunc2.ResolveScope(Type.IsNestedPublic, Type.IsNestedAssembly, Type.IsNestedFamily, Type.IsNestedPrivate, Type.IsNestedFamORAssem, Type.IsNestedFamANDAssem)
         End If
     End Function
 
@@ -297,8 +295,7 @@ Public NotInheritable Class NETAssemblyInfo
     End Function
 
     Private Function AcceptScope(ByVal Method As MethodBase) As Boolean
-        Dim M As MethodBase = Method
-        Return AcceptScope(UtilityFunc2.ResolveScope(M.IsPublic, M.IsAssembly, M.IsFamily, M.IsPrivate, M.IsFamilyOrAssembly, M.IsFamilyAndAssembly))
+        Return AcceptScope(UtilityFunc2.ResolveScope(Method.IsPublic, Method.IsAssembly, Method.IsFamily, Method.IsPrivate, Method.IsFamilyOrAssembly, Method.IsFamilyAndAssembly))
     End Function
 
 End Class

@@ -30,13 +30,8 @@ Public Class NETAssemblyLoader
     ''' </summary>
     Public Function LoadFile(ByVal Filename As String) As INETAssemblyInfo Implements INETAssemblyLoader.LoadFile
         Try
-
-            Dim A As Assembly
-
             ' A reflection-only load lets types be inspected but never executed.
-            A = Reflection.Assembly.ReflectionOnlyLoadFrom(Filename)
-
-            Return GetInfo(A)
+            Return GetInfo(Reflection.Assembly.ReflectionOnlyLoadFrom(Filename))
         Catch ex As Exception
             mErrorMessage = ex.Message
             Return Nothing
@@ -45,12 +40,7 @@ Public Class NETAssemblyLoader
 
     Public Function LoadAssembly(ByVal AssemblyName As String) As INETAssemblyInfo Implements INETAssemblyLoader.LoadAssembly
         Try
-
-            Dim A As Assembly
-
-            A = Reflection.Assembly.ReflectionOnlyLoad(AssemblyName)
-
-            Return GetInfo(A)
+            Return GetInfo(Reflection.Assembly.ReflectionOnlyLoad(AssemblyName))
         Catch ex As Exception
             mErrorMessage = ex.Message
             Return Nothing
@@ -59,12 +49,7 @@ Public Class NETAssemblyLoader
 
     Public Function LoadAssemblyFullName(ByVal AssemblyName As String) As INETAssemblyInfo Implements INETAssemblyLoader.LoadAssemblyFullName
         Try
-
-            Dim A As Assembly
-
-            A = Reflection.Assembly.ReflectionOnlyLoad(AssemblyName)
-
-            Return GetInfo(A)
+            Return GetInfo(Reflection.Assembly.ReflectionOnlyLoad(AssemblyName))
         Catch ex As Exception
             mErrorMessage = ex.Message
             Return Nothing

@@ -60,9 +60,7 @@ Friend Class NETEnum
                     ' An enum also has a non-literal instance field that holds its underlying
                     ' value. IsLiteral keeps only the declared constants.
                     If Field.IsLiteral Then
-                        Dim Constant As NETEnumConstant
-                        Constant = New NETEnumConstant(Field)
-                        Ret.Add(Constant)
+                        Ret.Add(New NETEnumConstant(Field))
                     End If
                 End If
             Next

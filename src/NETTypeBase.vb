@@ -39,13 +39,9 @@ Friend MustInherit Class NETTypeBase
 
     Protected ReadOnly Property GUID() As String
         Get
-            Dim Ret As String
-
             ' This gives the upper-case GUID wrapped in braces, in the form
             ' "{XXXXXXXX-XXXX-XXXX-XXXX-XXXXXXXXXXXX}".
-            Ret = "{" & ThisType.GUID.ToString.ToUpper & "}"
-
-            Return Ret
+            Return "{" & ThisType.GUID.ToString.ToUpper & "}"
         End Get
     End Property
 

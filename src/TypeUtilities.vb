@@ -117,17 +117,15 @@ Module TypeUtilities
             If Type.IsGenericType Then
                 ' If we have a name like IEnumerable`1 we need to strip off everything from ` onwards
                 If Type.Name.Contains("`") Then
-                    Thistype = Type.Name
                     ' "IEnumerable`1" becomes "IEnumerable".
-                    Thistype = Thistype.Substring(0, Type.Name.IndexOf("`"))
+                    Thistype = Type.Name.Substring(0, Type.Name.IndexOf("`"))
                 Else
                     Thistype = Type.Name
                 End If
                 ' Nullable(Of T) is written as "T?" and returned early, with no namespace prefix
                 ' and no Of list.
                 If Type.Name = "Nullable`1" AndAlso Type.Namespace = "System" Then
-                    Thistype = GetGenericTypeParameters_Work(Type) & "?"
-                    Return Thistype
+                    Return GetGenericTypeParameters_Work(Type) & "?"
                 End If
                 If Type.IsGenericType Then
                     Thistype &= GetGenericTypeParameters(Type)
