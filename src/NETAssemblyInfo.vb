@@ -252,11 +252,11 @@ Public NotInheritable Class NETAssemblyInfo
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
-    Private Sub Dispose1() Implements System.IDisposable.Dispose
+    Private Sub IDisposable_Dispose() Implements System.IDisposable.Dispose
         Me.Dispose()
     End Sub
 
-    Private Sub Dispose2() Implements INETAssemblyInfo.Dispose
+    Private Sub INETAssemblyInfo_Dispose() Implements INETAssemblyInfo.Dispose
         Me.Dispose()
     End Sub
 #End Region

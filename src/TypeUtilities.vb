@@ -206,7 +206,7 @@ Module TypeUtilities
     ''' Number of nested calls to GetDetailedGenericTypeParameters_Work currently running. At depth
     ''' 4 or more, constraints are written with plain ToString.
     ''' </summary>
-    Dim NDGTPW As Integer = 0
+    Dim GenericParametersDepth As Integer = 0
 
     ''' <summary>
     ''' Output looks like "Out T As {IComparable, Class, New}". A single constraint gets no braces,
@@ -215,7 +215,7 @@ Module TypeUtilities
     Private Function GetDetailedGenericTypeParameters_Work(ByVal GenericArguments As Type(), Optional ByVal Context As Type = Nothing) As String
         Dim i, j As Integer
         Dim Ret As String = ""
-        NDGTPW += 1
+        GenericParametersDepth += 1
         For Each GenArg As Type In GenericArguments
             If Ret.Length > 0 Then Ret &= ", "
             Dim paramAttr As System.Reflection.GenericParameterAttributes = GenArg.GenericParameterAttributes And _
@@ -242,7 +242,7 @@ Module TypeUtilities
                             Continue For
                         End If
                         If Len(AsName) > 0 Then AsName &= ", "
-                        If NDGTPW >= 4 Then
+                        If GenericParametersDepth >= 4 Then
                             AsName &= p.ToString()
                         ElseIf Context Is Nothing Then
                             AsName &= GetTypeName(p, GenArg)
@@ -265,7 +265,7 @@ Module TypeUtilities
             End If
         Next
         ' Must balance the increment at the start of this function.
-        NDGTPW -= 1
+        GenericParametersDepth -= 1
         Return Ret
     End Function
 
