@@ -4,14 +4,6 @@ Friend Class NETEnum
     Inherits NETTypeBase
     Implements INETEnum
 
-    ''' <summary>
-    ''' Inside this class, Type refers to this function, so the Type.GetMembers call in Constants
-    ''' reads ThisType.
-    ''' </summary>
-    Private Function Type() As Type
-        Return ThisType
-    End Function
-
     Friend Sub New(ByVal Type As Type, ByVal Info As NETAssemblyInfo)
         MyBase.New(Type, Info)
     End Sub
@@ -53,7 +45,7 @@ Friend Class NETEnum
         Get
             Dim Ret As New List(Of INETEnumConstant)
 
-            For Each Member As MemberInfo In Type.GetMembers(BindingFlags.Public Or BindingFlags.DeclaredOnly Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static)
+            For Each Member As MemberInfo In ThisType.GetMembers(BindingFlags.Public Or BindingFlags.DeclaredOnly Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static)
                 If Member.MemberType = MemberTypes.Field Then
                     Dim Field As FieldInfo = Member
 
