@@ -179,18 +179,14 @@ Public NotInheritable Class NETAssemblyInfo
 
     Private Sub InitXML()
         Dim XMLFile As String
-        Try
-            If IsGAC() Then
-                Dim Path As String = RuntimeEnvironment.GetRuntimeDirectory
-                XMLFile = IO.Path.Combine(Path, System.IO.Path.ChangeExtension(System.IO.Path.GetFileName(Filename), ".xml"))
-                XMLDoc = New XMLDoc(XMLFile)
-            Else
-                XMLFile = IO.Path.ChangeExtension(Filename, ".xml")
-                Me.XMLDoc = New XMLDoc(XMLFile)
-            End If
-        Finally
-
-        End Try
+        If IsGAC() Then
+            Dim Path As String = RuntimeEnvironment.GetRuntimeDirectory
+            XMLFile = IO.Path.Combine(Path, System.IO.Path.ChangeExtension(System.IO.Path.GetFileName(Filename), ".xml"))
+            XMLDoc = New XMLDoc(XMLFile)
+        Else
+            XMLFile = IO.Path.ChangeExtension(Filename, ".xml")
+            Me.XMLDoc = New XMLDoc(XMLFile)
+        End If
     End Sub
 
     Friend Function Resolve(ByVal Sender As Object, ByVal args As System.ResolveEventArgs) As System.Reflection.Assembly
