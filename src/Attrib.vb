@@ -3,10 +3,10 @@ Imports System.Reflection
 Module Attrib
 
     ''' <summary>
-    ''' Gets a value indicating whether CallerMemberInfo MemberInfo, CallerParamInfo Parameter or CallerTypeInfo Type instance has the specified attribute.
-    ''' <paramref name="Member">CallerMemberInfo MemberInfo instance. </paramref>
+    ''' Gets a value indicating whether a MemberInfo, ParameterInfo or Type instance has the specified attribute.
+    ''' <paramref name="Member">MemberInfo instance. </paramref>
     ''' <paramref name="AttributeName">Name of the attribute to search for.</paramref>
-    ''' True if CallerMemberInfo has AttributeName; otherwise, False.
+    ''' True if Member has AttributeName; otherwise, False.
     ''' </summary>
     ''' <remarks>Attrib method, homemade </remarks>
     Friend Function HasAttribute(Member As MemberInfo, AttributeName As String) As Boolean
@@ -20,10 +20,10 @@ Module Attrib
         Return False
     End Function
     ''' <summary>
-    ''' Gets a value indicating whether CallerMemberInfo MemberInfo, CallerParamInfo Parameter or CallerTypeInfo Type instance has the specified attribute.
-    ''' <paramref name="Param">CallerMemberInfo Parameter instance. </paramref>
+    ''' Gets a value indicating whether a MemberInfo, ParameterInfo or Type instance has the specified attribute.
+    ''' <paramref name="Param">ParameterInfo instance. </paramref>
     ''' <paramref name="AttributeName">Name of the attribute to search for.</paramref>
-    ''' True if CallerMemberInfo has AttributeName; otherwise, False.
+    ''' True if Param has AttributeName; otherwise, False.
     ''' </summary>
     ''' <remarks>Attrib method, homemade </remarks>
     Friend Function HasAttribute(Param As ParameterInfo, AttributeName As String) As Boolean
